@@ -208,7 +208,7 @@ Public Class Main
                 SB.AppendLine()
                 TextBoxBuildStatus.Text = SB.ToString
 
-                Dim bvex As String = Environment.CurrentDirectory.Substring(0, Environment.CurrentDirectory.LastIndexOf("\")) & "\bve\bve5"
+                Dim bvex As String = Environment.CurrentDirectory.Substring(0, Environment.CurrentDirectory.LastIndexOf(Path.DirectorySeparatorChar)) & "\bve\bve5"
 
 
                 Dim rsound() As String = dtmp_sounds.Trim.Split(ControlChars.Lf)
@@ -266,7 +266,7 @@ Public Class Main
                 Next
 
 
-                Dim btrainDir As String = Environment.CurrentDirectory.Substring(0, Environment.CurrentDirectory.LastIndexOf("\")) & "\bve\bve5\trains\" & train_name
+                Dim btrainDir As String = Environment.CurrentDirectory.Substring(0, Environment.CurrentDirectory.LastIndexOf(Path.DirectorySeparatorChar)) & "\bve\bve5\trains\" & train_name
 
 
                 SB.AppendLine("Copying train data folder .... ")
@@ -283,7 +283,7 @@ Public Class Main
     End Sub
 
     Private Sub ButtonXMLBrowse_Click(sender As Object, e As EventArgs) Handles ButtonXMLBrowse.Click
-        Dim gbdir As String = Environment.CurrentDirectory.Substring(0, Environment.CurrentDirectory.LastIndexOf("\")) & "\data"
+        Dim gbdir As String = Environment.CurrentDirectory.Substring(0, Environment.CurrentDirectory.LastIndexOf(Path.DirectorySeparatorChar)) & "\data"
         If Not gbdir = "" Then
             OpenFileDialog1.InitialDirectory = gbdir
         End If
