@@ -56,9 +56,13 @@ Public Class MainTests
         dialog.Controls.OfType(Of Button).First(Function(b) b.Text = text).PerformClick()
     End Sub
 
-    Private Shared Function MessageText(messageBox As Form) As String
-        Return CStr(messageBox.GetType().GetField("msgbox_text", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(messageBox))
-    End Function
+    ' Answers the next message box and hands on its text (Mono keeps it in the field msgbox_text).
+    Private Sub WhenMessageShows(read As Action(Of String))
+        WhenDialogOpens(Sub(messageBox)
+                            read(CStr(messageBox.GetType().GetField("msgbox_text", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(messageBox)))
+                            messageBox.Close()
+                        End Sub)
+    End Sub
 
     <Fact>
     Public Sub Start_FillsBothFolderBoxesFromConfig()
@@ -167,10 +171,7 @@ wind, sounds\wind.wav
              </bve>.Save(xmlFile)
         WriteConfig(Folder("res"), Folder("scn"))
         Dim message As String = Nothing
-        WhenDialogOpens(Sub(dialog)
-                            message = MessageText(dialog)
-                            dialog.Close()
-                        End Sub)
+        WhenMessageShows(Sub(text) message = text)
         form.Show()
         form.TextBoxXMLfile.Text = xmlFile
         form.ButtonBuild.PerformClick()
@@ -204,10 +205,7 @@ wind, sounds\wind.wav
     Public Sub Build_WithNoXmlFile_SaysFileNotExistAndWritesNothing()
         WriteConfig(Folder("res"), Folder("scn"))
         Dim message As String = Nothing
-        WhenDialogOpens(Sub(dialog)
-                            message = MessageText(dialog)
-                            dialog.Close()
-                        End Sub)
+        WhenMessageShows(Sub(text) message = text)
         form.Show()
         form.ButtonBuild.PerformClick()
 
