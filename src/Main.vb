@@ -217,6 +217,7 @@ Public Class Main
                 For i As Integer = (1) To rsound.Length - 1
 
                     Dim soundItem() As String = rsound(i).Split(",")
+                    If soundItem.Length < 2 Then Continue For
 
                     dests = bvex & "\" & soundItem(1).Trim
 
@@ -245,6 +246,7 @@ Public Class Main
 
                 For i As Integer = (1) To rsound3d.Length - 1
                     Dim sound3dItem() As String = rsound3d(i).Split(",")
+                    If sound3dItem.Length < 2 Then Continue For
 
                     dests3d = bvex & "\" & sound3dItem(1).Trim
 
@@ -311,6 +313,11 @@ Public Class Main
     End Sub
 
     Private Sub BackgroundWorker2_RunWorkerCompleted(sender As Object, e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BackgroundWorker2.RunWorkerCompleted
+        If e.Error IsNot Nothing Then
+            TextBoxBuildStatus.Text &= "Structure files not copied ..... [Error : " & e.Error.Message & "]"
+            MessageBox.Show(e.Error.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Exit Sub
+        End If
         TextBoxBuildStatus.Text &= "Structure files copied."
         ProgressBarBuild.Value = 100
         MessageBox.Show("BVE 5 Trainsim route created successfully.", "Finish", MessageBoxButtons.OK, MessageBoxIcon.Information)

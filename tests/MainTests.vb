@@ -64,6 +64,21 @@ Public Class MainTests
                         End Sub)
     End Sub
 
+    ' Clicks Build with the given XML file and waits for the message box that ends it; hands on its text.
+    Private Function Build(xmlFile As String) As String
+        Dim message As String = Nothing
+        WhenMessageShows(Sub(text) message = text)
+        form.Show()
+        form.TextBoxXMLfile.Text = xmlFile
+        form.ButtonBuild.PerformClick()
+        Dim deadline = Date.Now.AddSeconds(60)
+        Do While message Is Nothing AndAlso Date.Now < deadline
+            Application.DoEvents()
+            Thread.Sleep(10)
+        Loop
+        Return message
+    End Function
+
     <Fact>
     Public Sub Start_FillsBothFolderBoxesFromConfig()
         WriteConfig(Folder("res"), Folder("scn"))
@@ -157,6 +172,7 @@ st1, One
                  </station>
                  <sound>
 Sound List
+
 bell, sounds\bell.wav
 gone, sounds\missing.wav
 horn, sounds\horn.wav
@@ -170,25 +186,15 @@ wind, sounds\wind.wav
                  </signal>
              </bve>.Save(xmlFile)
         WriteConfig(Folder("res"), Folder("scn"))
-        Dim message As String = Nothing
-        WhenMessageShows(Sub(text) message = text)
-        form.Show()
-        form.TextBoxXMLfile.Text = xmlFile
-        form.ButtonBuild.PerformClick()
-        Dim deadline = Date.Now.AddSeconds(60)
-        Do While message Is Nothing AndAlso Date.Now < deadline
-            Application.DoEvents()
-            Thread.Sleep(10)
-        Loop
 
-        Assert.Equal("BVE 5 Trainsim route created successfully.", message)
+        Assert.Equal("BVE 5 Trainsim route created successfully.", Build(xmlFile))
         Dim route = Path.Combine(Folder("scn"), "Line")
         Dim read = Function(file As String) IO.File.ReadAllText(Path.Combine(route, file))
         Assert.Equal("Route = Line\map.txt", IO.File.ReadAllText(Path.Combine(Folder("scn"), "demo.txt")))
         Assert.Equal("rail, rail.x", read("structures/structures.txt"))
         Assert.Equal("0; Track.Put(0);", read("map.txt"))
         Assert.Equal("st1, One", read("stations.txt"))
-        Assert.Equal("Sound List" & vbLf & "bell, sounds\bell.wav" & vbLf & "gone, sounds\missing.wav" & vbLf & "horn, sounds\horn.wav", read("sounds.txt"))
+        Assert.Equal("Sound List" & vbLf & vbLf & "bell, sounds\bell.wav" & vbLf & "gone, sounds\missing.wav" & vbLf & "horn, sounds\horn.wav", read("sounds.txt"))
         Assert.Equal("Sound 3D List" & vbLf & "wind, sounds\wind.wav", read("sounds3d.txt"))
         Assert.Equal("0, sig0", read("signals.txt"))
         For Each copied In {"sounds/bell.wav", "sounds/horn.wav", "sounds/wind.wav"}
@@ -202,14 +208,21 @@ wind, sounds\wind.wav
     End Sub
 
     <Fact>
+    Public Sub Build_WhenTheResourcesFolderIsMissing_ShowsTheErrorNotSuccess()
+        Directory.CreateDirectory(Path.Combine(root, "bve", "bve5", "trains", "T1"))
+        Dim xmlFile = Path.Combine(Folder("data"), "route.xml")
+        Call <bve><gbm><route_id>demo</route_id><route_name>Line</route_name><train>T1</train></gbm><sound>List</sound><sound3d>List</sound3d></bve>.Save(xmlFile)
+        WriteConfig(Folder("nowhere"), Folder("scn"))
+
+        Assert.Contains(Folder("nowhere"), Build(xmlFile))
+        Assert.Contains("Structure files not copied ..... [Error : ", form.TextBoxBuildStatus.Text)
+    End Sub
+
+    <Fact>
     Public Sub Build_WithNoXmlFile_SaysFileNotExistAndWritesNothing()
         WriteConfig(Folder("res"), Folder("scn"))
-        Dim message As String = Nothing
-        WhenMessageShows(Sub(text) message = text)
-        form.Show()
-        form.ButtonBuild.PerformClick()
 
-        Assert.Equal("File not exist.", message)
+        Assert.Equal("File not exist.", Build(""))
         Assert.Empty(Directory.GetFileSystemEntries(Folder("scn")))
     End Sub
 
