@@ -124,6 +124,8 @@ Public Class Main
     End Sub
 
     Private Sub ButtonBuild_Click(sender As Object, e As EventArgs) Handles ButtonBuild.Click
+        resdir = TextBoxResource.Text
+        scndir = TextBoxScenarios.Text
 
         If File.Exists(TextBoxXMLfile.Text) Then
 
@@ -211,7 +213,7 @@ Public Class Main
                 Dim bvex As String = Environment.CurrentDirectory.Substring(0, Environment.CurrentDirectory.LastIndexOf(Path.DirectorySeparatorChar)) & "\bve\bve5"
 
 
-                Dim rsound() As String = dtmp_sounds.Trim.Split(ControlChars.Lf)
+                Dim rsound() As String = Trim(dtmp_sounds).Split(ControlChars.Lf)
                 Dim dests As String
 
                 For i As Integer = (1) To rsound.Length - 1
@@ -237,11 +239,11 @@ Public Class Main
                     End If
 
 
-                    ProgressBarBuild.Value = (Math.Abs((i / rsound.Length - 1) * 100))
+                    ProgressBarBuild.Value = (Math.Abs((i / (rsound.Length - 1)) * 100))
 
                 Next
 
-                Dim rsound3d() As String = dtmp_sounds3d.Trim.Split(ControlChars.Lf)
+                Dim rsound3d() As String = Trim(dtmp_sounds3d).Split(ControlChars.Lf)
                 Dim dests3d As String
 
                 For i As Integer = (1) To rsound3d.Length - 1
@@ -264,7 +266,7 @@ Public Class Main
                         TextBoxBuildStatus.Text = SB.ToString
                     End If
 
-                    ProgressBarBuild.Value = (Math.Abs((i / rsound3d.Length - 1) * 100))
+                    ProgressBarBuild.Value = (Math.Abs((i / (rsound3d.Length - 1)) * 100))
                 Next
 
 
@@ -301,6 +303,11 @@ Public Class Main
     End Sub
 
     Private Sub BackgroundWorker1_RunWorkerCompleted(sender As Object, e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BackgroundWorker1.RunWorkerCompleted
+        If e.Error IsNot Nothing Then
+            TextBoxBuildStatus.Text &= "Train files not copied ..... [Error : " & e.Error.Message & "]"
+            MessageBox.Show(e.Error.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Exit Sub
+        End If
         TextBoxBuildStatus.Text &= "Train files copied." & vbNewLine & vbNewLine & "Copying strcture files ...." & vbNewLine
 
         BackgroundWorker2.RunWorkerAsync(New Object() {resdir, strDir})
