@@ -214,27 +214,27 @@ Public Class Main
 
 
                 Dim rsound() As String = Trim(dtmp_sounds).Split(ControlChars.Lf)
-                Dim dests As String
+                Dim soundFile As String
 
                 For i As Integer = (1) To rsound.Length - 1
 
                     Dim soundItem() As String = rsound(i).Split(",")
                     If soundItem.Length < 2 Then Continue For
 
-                    dests = bvex & "\" & soundItem(1).Trim
+                    soundFile = bvex & "\" & soundItem(1).Trim
 
-                    If File.Exists(dests) Then
+                    If File.Exists(soundFile) Then
                         Try
-                            My.Computer.FileSystem.CopyFile(dests, stdir & "\" & soundItem(1).Trim, True)
-                            SB.AppendLine("Copying : " & dests & "..... [Success]")
+                            My.Computer.FileSystem.CopyFile(soundFile, stdir & "\" & soundItem(1).Trim, True)
+                            SB.AppendLine("Copying : " & soundFile & "..... [Success]")
                             TextBoxBuildStatus.Text = SB.ToString
                         Catch ex As Exception
-                            SB.AppendLine("Copying : " & dests & "..... [Error : " & ex.Message & "]")
+                            SB.AppendLine("Copying : " & soundFile & "..... [Error : " & ex.Message & "]")
                             TextBoxBuildStatus.Text = SB.ToString
 
                         End Try
                     Else
-                        SB.AppendLine("Copying : " & dests & "..... [File not exist]")
+                        SB.AppendLine("Copying : " & soundFile & "..... [File not exist]")
                         TextBoxBuildStatus.Text = SB.ToString
                     End If
 
@@ -244,25 +244,25 @@ Public Class Main
                 Next
 
                 Dim rsound3d() As String = Trim(dtmp_sounds3d).Split(ControlChars.Lf)
-                Dim dests3d As String
+                Dim sound3dFile As String
 
                 For i As Integer = (1) To rsound3d.Length - 1
                     Dim sound3dItem() As String = rsound3d(i).Split(",")
                     If sound3dItem.Length < 2 Then Continue For
 
-                    dests3d = bvex & "\" & sound3dItem(1).Trim
+                    sound3dFile = bvex & "\" & sound3dItem(1).Trim
 
-                    If File.Exists(dests3d) Then
+                    If File.Exists(sound3dFile) Then
                         Try
-                            My.Computer.FileSystem.CopyFile(dests3d, stdir & "\" & sound3dItem(1).Trim, True)
-                            SB.AppendLine("Copying : " & dests3d & "..... [Success]")
+                            My.Computer.FileSystem.CopyFile(sound3dFile, stdir & "\" & sound3dItem(1).Trim, True)
+                            SB.AppendLine("Copying : " & sound3dFile & "..... [Success]")
                             TextBoxBuildStatus.Text = SB.ToString
                         Catch ex As Exception
-                            SB.AppendLine("Copying : " & dests3d & "..... [Error : " & ex.Message & "]")
+                            SB.AppendLine("Copying : " & sound3dFile & "..... [Error : " & ex.Message & "]")
                             TextBoxBuildStatus.Text = SB.ToString
                         End Try
                     Else
-                        SB.AppendLine("Copying : " & dests3d & "..... [File not exist]")
+                        SB.AppendLine("Copying : " & sound3dFile & "..... [File not exist]")
                         TextBoxBuildStatus.Text = SB.ToString
                     End If
 
