@@ -148,7 +148,7 @@ Public Class Main
 
                 'read gbmaps xml
                 Dim version As String = xmldoc.<bve>.<gbm>.<gver>.Value
-                Dim bverx As String = xmldoc.<bve>.<gbm>.<bver>.Value
+                Dim bver As String = xmldoc.<bve>.<gbm>.<bver>.Value
                 Dim route_id As String = xmldoc.<bve>.<gbm>.<route_id>.Value
                 Dim route_name As String = xmldoc.<bve>.<gbm>.<route_name>.Value
                 Dim train_name As String = xmldoc.<bve>.<gbm>.<train>.Value
@@ -210,7 +210,7 @@ Public Class Main
                 SB.AppendLine()
                 TextBoxBuildStatus.Text = SB.ToString
 
-                Dim bvex As String = Environment.CurrentDirectory.Substring(0, Environment.CurrentDirectory.LastIndexOf(Path.DirectorySeparatorChar)) & "\bve\bve5"
+                Dim bveDir As String = Environment.CurrentDirectory.Substring(0, Environment.CurrentDirectory.LastIndexOf(Path.DirectorySeparatorChar)) & "\bve\bve5"
 
 
                 Dim rsound() As String = Trim(dtmp_sounds).Split(ControlChars.Lf)
@@ -221,7 +221,7 @@ Public Class Main
                     Dim soundItem() As String = rsound(i).Split(",")
                     If soundItem.Length < 2 Then Continue For
 
-                    soundFile = bvex & "\" & soundItem(1).Trim
+                    soundFile = bveDir & "\" & soundItem(1).Trim
 
                     If File.Exists(soundFile) Then
                         Try
@@ -250,7 +250,7 @@ Public Class Main
                     Dim sound3dItem() As String = rsound3d(i).Split(",")
                     If sound3dItem.Length < 2 Then Continue For
 
-                    sound3dFile = bvex & "\" & sound3dItem(1).Trim
+                    sound3dFile = bveDir & "\" & sound3dItem(1).Trim
 
                     If File.Exists(sound3dFile) Then
                         Try
