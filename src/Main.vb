@@ -216,7 +216,7 @@ Public Class Main
                 Dim rsound() As String = Trim(dtmp_sounds).Split(ControlChars.Lf)
                 Dim soundFile As String
 
-                For i As Integer = (1) To rsound.Length - 1
+                For i As Integer = 1 To rsound.Length - 1
 
                     Dim soundItem() As String = rsound(i).Split(",")
                     If soundItem.Length < 2 Then Continue For
@@ -239,14 +239,14 @@ Public Class Main
                     End If
 
 
-                    ProgressBarBuild.Value = (Math.Abs((i / (rsound.Length - 1)) * 100))
+                    ProgressBarBuild.Value = i / (rsound.Length - 1) * 100
 
                 Next
 
                 Dim rsound3d() As String = Trim(dtmp_sounds3d).Split(ControlChars.Lf)
                 Dim sound3dFile As String
 
-                For i As Integer = (1) To rsound3d.Length - 1
+                For i As Integer = 1 To rsound3d.Length - 1
                     Dim sound3dItem() As String = rsound3d(i).Split(",")
                     If sound3dItem.Length < 2 Then Continue For
 
@@ -266,7 +266,7 @@ Public Class Main
                         TextBoxBuildStatus.Text = SB.ToString
                     End If
 
-                    ProgressBarBuild.Value = (Math.Abs((i / (rsound3d.Length - 1)) * 100))
+                    ProgressBarBuild.Value = i / (rsound3d.Length - 1) * 100
                 Next
 
 
