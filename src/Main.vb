@@ -34,15 +34,15 @@ Public Class Main
                     ErrorProvider1.SetError(TextBoxScenarios, Nothing)
                 End If
 
-                Dim pd As XDocument
+                Dim bConfig As XDocument
 
             If Not File.Exists("bconfig.xml") Then
                 Try
 
 
-                    pd = New XDocument(New XDeclaration("1.0", "utf-8", Nothing))
-                    pd.Add(New XElement("dir", New XElement("gbres", TextBoxResource.Text), New XElement("bvedir", TextBoxScenarios.Text)))
-                    pd.Save("bconfig.xml")
+                    bConfig = New XDocument(New XDeclaration("1.0", "utf-8", Nothing))
+                    bConfig.Add(New XElement("dir", New XElement("gbres", TextBoxResource.Text), New XElement("bvedir", TextBoxScenarios.Text)))
+                    bConfig.Save("bconfig.xml")
                 Catch ex As Exception
                     MessageBox.Show(ex.Message)
                 End Try
@@ -82,14 +82,14 @@ Public Class Main
                     ErrorProvider1.SetError(TextBoxScenarios, Nothing)
                 End If
 
-                Dim pd As XDocument
+                Dim bConfig As XDocument
             If Not File.Exists("bconfig.xml") Then
                 Try
 
 
-                    pd = New XDocument(New XDeclaration("1.0", "utf-8", Nothing))
-                    pd.Add(New XElement("dir", New XElement("gbres", TextBoxResource.Text), New XElement("bvedir", TextBoxScenarios.Text)))
-                    pd.Save("bconfig.xml")
+                    bConfig = New XDocument(New XDeclaration("1.0", "utf-8", Nothing))
+                    bConfig.Add(New XElement("dir", New XElement("gbres", TextBoxResource.Text), New XElement("bvedir", TextBoxScenarios.Text)))
+                    bConfig.Save("bconfig.xml")
                 Catch ex As Exception
                     MessageBox.Show(ex.Message)
                 End Try
